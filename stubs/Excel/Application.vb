@@ -1,0 +1,129 @@
+' Stand-in for Excel's Application (a host program, not rebuilt): plain state and an in-memory
+' workbook, with only the members the project calls.
+Namespace Microsoft.Office.Interop.Excel
+    Public Class Application
+        Private Shared s_running As Application
+
+        Public Property Visible As Boolean = True
+        Public ReadOnly Property Workbooks As Workbooks
+        Public ReadOnly Property COMAddIns As Object = New COMAddIns()
+        Friend m_activeWorkbook As Workbook
+        Friend m_selection As Range
+
+        ''' <summary>
+        ''' A new Excel starts with one workbook and becomes the running one that GetObject finds.
+        ''' </summary>
+        Public Sub New()
+            Workbooks = New Workbooks(Me)
+            Workbooks.Add()
+            s_running = Me
+        End Sub
+
+        ''' <summary>
+        ''' The Excel that runs in this process, started here when there is none yet.
+        ''' </summary>
+        Public Shared Function Running() As Application
+            If s_running Is Nothing Then s_running = New Application()
+            Return s_running
+        End Function
+
+        Public ReadOnly Property ActiveWorkbook As Workbook
+            Get
+                Return m_activeWorkbook
+            End Get
+        End Property
+
+        Public ReadOnly Property ActiveSheet As Object
+            Get
+                If m_activeWorkbook Is Nothing Then Return Nothing
+                Return m_activeWorkbook.ActiveSheet
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The selected range, as Object like Excel's.
+        ''' </summary>
+        Public ReadOnly Property Selection As Object
+            Get
+                Return m_selection
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Type 8 asks for an address and returns that range of the active sheet; any other type
+        ''' returns the text typed. Cancel (an empty answer) returns False, as Excel does.
+        ''' </summary>
+        Public Function InputBox(Prompt As String, Optional Title As Object = Nothing, Optional [Default] As Object = Nothing,
+                                 Optional Left As Object = Nothing, Optional Top As Object = Nothing, Optional HelpFile As Object = Nothing,
+                                 Optional HelpContextID As Object = Nothing, Optional Type As Object = Nothing) As Object
+            Dim answer As String = Interaction.InputBox(Prompt, If(Title Is Nothing, "Input", CStr(Title)), If([Default] Is Nothing, "", CStr([Default])))
+            If answer = "" Then Return False
+            If Type IsNot Nothing AndAlso CInt(Type) = 8 Then Return ActiveSheet.Range(answer)
+            Return answer
+        End Function
+    End Class
+
+    Public Class Workbooks
+        Implements IEnumerable
+        Private ReadOnly m_app As Application
+        Private ReadOnly m_list As New List(Of Workbook)
+
+        Friend Sub New(app As Application)
+            m_app = app
+        End Sub
+
+        Public Function Add() As Workbook
+            Return Open("Book" & (m_list.Count + 1))
+        End Function
+
+        ''' <summary>
+        ''' Opens a workbook of that name with one empty sheet, and activates it.
+        ''' </summary>
+        Public Function Open(Filename As String) As Workbook
+            Dim wb As New Workbook(m_app, Filename)
+            m_list.Add(wb)
+            wb.Activate()
+            Return wb
+        End Function
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return m_list.Count
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return m_list.GetEnumerator()
+        End Function
+    End Class
+
+    Public Class Workbook
+        Public ReadOnly Property Application As Application
+        Public ReadOnly Property FullName As String
+        Public ReadOnly Property Worksheets As New List(Of Worksheet)
+        Friend m_activeSheet As Worksheet
+
+        Friend Sub New(app As Application, fullName As String)
+            Application = app
+            Me.FullName = fullName
+            m_activeSheet = New Worksheet(Me, "Sheet1")
+            Worksheets.Add(m_activeSheet)
+        End Sub
+
+        Public ReadOnly Property Name As String
+            Get
+                Return IO.Path.GetFileName(FullName.Replace("\", "/"))
+            End Get
+        End Property
+
+        Public ReadOnly Property ActiveSheet As Object
+            Get
+                Return m_activeSheet
+            End Get
+        End Property
+
+        Public Sub Activate()
+            Application.m_activeWorkbook = Me
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,14 @@
+' Stand-in for Excel's interop enumerations: the members the project names, with Excel's own values.
+Namespace Microsoft.Office.Interop.Excel
+    Public Enum XlReferenceStyle
+        xlA1 = 1
+        xlR1C1 = -4150
+    End Enum
+
+    Public Enum XlDirection
+        xlDown = -4121
+        xlToLeft = -4159
+        xlToRight = -4161
+        xlUp = -4162
+    End Enum
+End Namespace

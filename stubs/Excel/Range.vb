@@ -1,0 +1,248 @@
+' Stand-in for Excel's Range: a block of cells (or several areas) of a stand-in worksheet, working
+' on the cells it covers.
+Namespace Microsoft.Office.Interop.Excel
+    <System.Reflection.DefaultMember("Item")>
+    Public Class Range
+        Implements IEnumerable
+
+        Private ReadOnly m_sheet As Worksheet
+        Friend ReadOnly Row1, Col1, Row2, Col2 As Integer
+        ''' <summary>Other areas after the first; Nothing for one block.</summary>
+        Friend ReadOnly m_parts As List(Of Range)
+        Friend CountRows As Boolean
+
+        Friend Sub New(sheet As Worksheet, r1 As Integer, c1 As Integer, r2 As Integer, c2 As Integer)
+            m_sheet = sheet
+            Row1 = r1 : Col1 = c1 : Row2 = r2 : Col2 = c2
+        End Sub
+
+        Friend Sub New(parts As List(Of Range))
+            Me.New(parts(0).m_sheet, parts(0).Row1, parts(0).Col1, parts(0).Row2, parts(0).Col2)
+            m_parts = parts
+        End Sub
+
+        Public ReadOnly Property Worksheet As Worksheet
+            Get
+                Return m_sheet
+            End Get
+        End Property
+
+        Public ReadOnly Property Application As Application
+            Get
+                Return m_sheet.Application
+            End Get
+        End Property
+
+        Public ReadOnly Property Row As Integer
+            Get
+                Return Row1
+            End Get
+        End Property
+
+        Public ReadOnly Property Column As Integer
+            Get
+                Return Col1
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The areas of the range, each one block.
+        ''' </summary>
+        Public ReadOnly Property Areas As List(Of Range)
+            Get
+                If m_parts Is Nothing Then Return New List(Of Range) From {Me}
+                Return m_parts
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The number of cells (of rows, for a sheet's Rows).
+        ''' </summary>
+        Public ReadOnly Property Count As Long
+            Get
+                If CountRows Then Return Row2 - Row1 + 1
+                Return Areas.Sum(Function(a) CLng(a.Row2 - a.Row1 + 1) * (a.Col2 - a.Col1 + 1))
+            End Get
+        End Property
+
+        Public ReadOnly Property Cells As Range
+            Get
+                Return Me
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The cell at (row, col) counted from the range's top-left cell; with one index, the cells
+        ''' are counted row by row.
+        ''' </summary>
+        Default Public ReadOnly Property Item(RowIndex As Integer, Optional ColumnIndex As Object = Nothing) As Range
+            Get
+                Dim r As Integer = RowIndex, c As Integer
+                If ColumnIndex Is Nothing Then
+                    Dim width As Integer = Col2 - Col1 + 1
+                    r = (RowIndex - 1) \ width + 1
+                    c = (RowIndex - 1) Mod width + 1
+                Else
+                    c = CInt(ColumnIndex)
+                End If
+                Return New Range(m_sheet, Row1 + r - 1, Col1 + c - 1, Row1 + r - 1, Col1 + c - 1)
+            End Get
+        End Property
+
+        Private Iterator Function EachCell() As IEnumerable(Of Range)
+            For Each a As Range In Areas
+                For r As Integer = a.Row1 To a.Row2
+                    For c As Integer = a.Col1 To a.Col2
+                        Yield New Range(m_sheet, r, c, r, c)
+                    Next
+                Next
+            Next
+        End Function
+
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return EachCell().GetEnumerator()
+        End Function
+
+        Private ReadOnly Property IsOneCell As Boolean
+            Get
+                Return m_parts Is Nothing AndAlso Row1 = Row2 AndAlso Col1 = Col2
+            End Get
+        End Property
+
+        Friend Function TopLeft(create As Boolean) As Cell
+            Return m_sheet.CellAt(Row1, Col1, create)
+        End Function
+
+        ''' <summary>
+        ''' One cell's value; for a block, a 1-based two-dimensional array. Setting a single value
+        ''' fills every cell; setting an array spreads it over the block.
+        ''' </summary>
+        Public Property Value As Object
+            Get
+                If IsOneCell Then
+                    Dim c As Cell = TopLeft(False)
+                    Return If(c Is Nothing, Nothing, c.Value)
+                End If
+                Dim arr(,) As Object = CType(Array.CreateInstance(GetType(Object), {Row2 - Row1 + 1, Col2 - Col1 + 1}, {1, 1}), Object(,))
+                For r As Integer = Row1 To Row2
+                    For c As Integer = Col1 To Col2
+                        Dim cel As Cell = m_sheet.CellAt(r, c, False)
+                        If cel IsNot Nothing Then arr(r - Row1 + 1, c - Col1 + 1) = cel.Value
+                    Next
+                Next
+                Return arr
+            End Get
+            Set(value As Object)
+                Dim arr As Array = TryCast(value, Array)
+                For Each cel As Range In EachCell()
+                    If arr Is Nothing Then
+                        cel.TopLeft(True).Value = value
+                    ElseIf arr.Rank = 2 Then
+                        cel.TopLeft(True).Value = arr.GetValue(cel.Row1 - Row1 + arr.GetLowerBound(0), cel.Col1 - Col1 + arr.GetLowerBound(1))
+                    End If
+                Next
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' Merges the range into one area, keeping the top-left value, as Excel does.
+        ''' </summary>
+        Public Sub Merge()
+            Dim v As Object = Value
+            If Not IsOneCell Then
+                v = CType(v, Object(,))(1, 1)
+            End If
+            For Each cel As Range In EachCell()
+                Dim c As Cell = cel.TopLeft(False)
+                If c IsNot Nothing Then c.Value = Nothing
+            Next
+            TopLeft(True).Value = v
+            m_sheet.m_merged.Add(New Range(m_sheet, Row1, Col1, Row2, Col2))
+        End Sub
+
+        ''' <summary>
+        ''' The merged area holding the top-left cell, or that cell alone.
+        ''' </summary>
+        Public ReadOnly Property MergeArea As Range
+            Get
+                For Each m As Range In m_sheet.m_merged
+                    If m.Row1 <= Row1 AndAlso Row1 <= m.Row2 AndAlso m.Col1 <= Col1 AndAlso Col1 <= m.Col2 Then Return m
+                Next
+                Return New Range(m_sheet, Row1, Col1, Row1, Col1)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' True when the range lies within one merged area.
+        ''' </summary>
+        Public ReadOnly Property MergeCells As Boolean
+            Get
+                Dim m As Range = MergeArea
+                Return (m.Row1 <> m.Row2 OrElse m.Col1 <> m.Col2) AndAlso Row2 <= m.Row2 AndAlso Col2 <= m.Col2
+            End Get
+        End Property
+
+        Public Shared Function ColumnName(col As Integer) As String
+            Dim s As String = ""
+            While col > 0
+                s = ChrW(65 + (col - 1) Mod 26) & s
+                col = (col - 1) \ 26
+            End While
+            Return s
+        End Function
+
+        ''' <summary>
+        ''' The A1 address, e.g. "$B$3:$C$5"; areas are joined by commas.
+        ''' </summary>
+        Public Function Address(Optional RowAbsolute As Object = True, Optional ColumnAbsolute As Object = True,
+                                Optional ReferenceStyle As XlReferenceStyle = XlReferenceStyle.xlA1) As String
+            If m_parts IsNot Nothing Then
+                Return String.Join(",", m_parts.Select(Function(a) a.Address(RowAbsolute, ColumnAbsolute, ReferenceStyle)))
+            End If
+            Dim cr As String = If(RowAbsolute Is Nothing OrElse CBool(RowAbsolute), "$", "")
+            Dim cc As String = If(ColumnAbsolute Is Nothing OrElse CBool(ColumnAbsolute), "$", "")
+            Dim s As String = cc & ColumnName(Col1) & cr & Row1
+            If Not IsOneCell Then s &= ":" & cc & ColumnName(Col2) & cr & Row2
+            Return s
+        End Function
+
+        ''' <summary>
+        ''' Ctrl+arrow from the top-left cell: to the far end of a filled run, else to the next
+        ''' filled cell, else to the sheet's edge.
+        ''' </summary>
+        Public Function [End](Direction As XlDirection) As Range
+            Dim dr As Integer = 0, dc As Integer = 0
+            Select Case Direction
+                Case XlDirection.xlUp : dr = -1
+                Case XlDirection.xlDown : dr = 1
+                Case XlDirection.xlToLeft : dc = -1
+                Case Else : dc = 1
+            End Select
+            Dim r As Integer = Row1, c As Integer = Col1
+            Dim inside = Function(rr As Integer, cc As Integer) rr >= 1 AndAlso cc >= 1 AndAlso rr <= Worksheet.MaxRows AndAlso cc <= Worksheet.MaxColumns
+            Dim filled = Function(rr As Integer, cc As Integer)
+                             Dim cel As Cell = m_sheet.CellAt(rr, cc, False)
+                             Return cel IsNot Nothing AndAlso cel.Value IsNot Nothing AndAlso CStr(cel.Value) <> ""
+                         End Function
+            If inside(r + dr, c + dc) AndAlso filled(r, c) AndAlso filled(r + dr, c + dc) Then
+                While inside(r + dr, c + dc) AndAlso filled(r + dr, c + dc)
+                    r += dr : c += dc
+                End While
+            Else
+                While inside(r + dr, c + dc)
+                    r += dr : c += dc
+                    If filled(r, c) Then Exit While
+                End While
+            End If
+            Return New Range(m_sheet, r, c, r, c)
+        End Function
+
+        ''' <summary>
+        ''' Makes the range Excel's selection.
+        ''' </summary>
+        Public Function [Select]() As Object
+            Application.m_selection = Me
+            Return True
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,85 @@
+' Stand-in for Excel's Worksheet: an in-memory grid of Excel's size holding only the cells used.
+Namespace Microsoft.Office.Interop.Excel
+    Public Class Worksheet
+        Public Const MaxRows As Integer = 1048576
+        Public Const MaxColumns As Integer = 16384
+
+        Public ReadOnly Property Parent As Workbook
+        Public Property Name As String
+        Private ReadOnly m_cells As New Dictionary(Of Long, Cell)
+        Friend ReadOnly m_merged As New List(Of Range)
+
+        Friend Sub New(wb As Workbook, name As String)
+            Parent = wb
+            Me.Name = name
+        End Sub
+
+        Public ReadOnly Property Application As Application
+            Get
+                Return Parent.Application
+            End Get
+        End Property
+
+        Public ReadOnly Property Cells As Range
+            Get
+                Return New Range(Me, 1, 1, MaxRows, MaxColumns)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' All rows; its Count is the sheet's row count.
+        ''' </summary>
+        Public ReadOnly Property Rows As Range
+            Get
+                Return New Range(Me, 1, 1, MaxRows, MaxColumns) With {.CountRows = True}
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' A1-style address: "B3", "$B$3:C5", or areas joined by commas.
+        ''' </summary>
+        Public Function Range(Cell1 As Object) As Range
+            Dim parts As New List(Of Range)
+            For Each area As String In CStr(Cell1).Replace("$", "").ToUpper().Split(","c)
+                Dim ends() As String = area.Trim().Split(":"c)
+                Dim a As Integer() = ParseCell(ends(0))
+                Dim b As Integer() = ParseCell(ends(ends.Length - 1))
+                parts.Add(New Range(Me, Math.Min(a(0), b(0)), Math.Min(a(1), b(1)), Math.Max(a(0), b(0)), Math.Max(a(1), b(1))))
+            Next
+            If parts.Count = 1 Then Return parts(0)
+            Return New Range(parts)
+        End Function
+
+        Private Shared Function ParseCell(s As String) As Integer()
+            Dim m = Text.RegularExpressions.Regex.Match(s, "^([A-Z]{1,3})([0-9]+)$")
+            If Not m.Success Then Throw New ArgumentException("Not a cell address: " & s)
+            Dim col As Integer = 0
+            For Each ch As Char In m.Groups(1).Value
+                col = col * 26 + (AscW(ch) - 64)
+            Next
+            Return {CInt(m.Groups(2).Value), col}
+        End Function
+
+        Public Sub Activate()
+            Parent.m_activeSheet = Me
+            Parent.Activate()
+        End Sub
+
+        Friend Function CellAt(row As Integer, col As Integer, create As Boolean) As Cell
+            Dim key As Long = CLng(row - 1) * MaxColumns + col
+            Dim c As Cell = Nothing
+            If Not m_cells.TryGetValue(key, c) AndAlso create Then
+                c = New Cell()
+                m_cells(key) = c
+            End If
+            Return c
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' One cell's content.
+    ''' </summary>
+    Friend Class Cell
+        Public Value As Object
+    End Class
+End Namespace
