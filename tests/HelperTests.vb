@@ -1,6 +1,3 @@
-Imports AddinHelper
-Imports Excel = Microsoft.Office.Interop.Excel
-
 Public Class HelperTests
 
     ''' <summary>
@@ -37,9 +34,9 @@ Public Class HelperTests
     <Fact>
     Public Sub OpExcel_AddressesWithoutDollarsAndColumnLetters()
         Dim r = NewSheet().Range("B3:C5")
-        Assert.Equal("B3:C5", OpExcel.Instance.GetRangeAddrStyle(r))
-        Assert.Equal("B:C", OpExcel.Instance.GetRangeColStr(r))
-        Assert.Equal("", OpExcel.Instance.GetRangeAddrStyle(Nothing))
+        Assert.Equal("B3:C5", AddinHelper.OpExcel.Instance.GetRangeAddrStyle(r))
+        Assert.Equal("B:C", AddinHelper.OpExcel.Instance.GetRangeColStr(r))
+        Assert.Equal("", AddinHelper.OpExcel.Instance.GetRangeAddrStyle(Nothing))
     End Sub
 
     <Fact>
@@ -48,11 +45,11 @@ Public Class HelperTests
         ws.Range("B7").Value = "x"
         ws.Range("C9").Value = "y"
         Dim r As Excel.Range = Nothing
-        Assert.True(OpExcel.Instance.GetLastBlankRow(ws.Range("B2"), 2, r))
-        Assert.Equal("B10", OpExcel.Instance.GetRangeAddrStyle(r))
-        Assert.True(OpExcel.Instance.GetLastBlankRow(ws.Range("B12"), 2, r))
-        Assert.Equal("B12", OpExcel.Instance.GetRangeAddrStyle(r))
-        Assert.False(OpExcel.Instance.GetLastBlankRow(ws.Range("B2"), -1, r))
+        Assert.True(AddinHelper.OpExcel.Instance.GetLastBlankRow(ws.Range("B2"), 2, r))
+        Assert.Equal("B10", AddinHelper.OpExcel.Instance.GetRangeAddrStyle(r))
+        Assert.True(AddinHelper.OpExcel.Instance.GetLastBlankRow(ws.Range("B12"), 2, r))
+        Assert.Equal("B12", AddinHelper.OpExcel.Instance.GetRangeAddrStyle(r))
+        Assert.False(AddinHelper.OpExcel.Instance.GetLastBlankRow(ws.Range("B2"), -1, r))
     End Sub
 
     <Fact>
@@ -60,37 +57,38 @@ Public Class HelperTests
         Dim ws = NewSheet()
         ws.Range("B2").Value = 42
         ws.Range("B2:C3").Merge()
-        Assert.Equal("42", OpExcel.Instance.ReadRangeV(ws.Range("C3"), True))
-        Assert.Equal("", OpExcel.Instance.ReadRangeV(ws.Range("C3")))
-        Assert.Equal("42", OpExcel.Instance.ReadRangeV(ws.Range("B2")))
+        Assert.Equal("42", AddinHelper.OpExcel.Instance.ReadRangeV(ws.Range("C3"), True))
+        Assert.Equal("", AddinHelper.OpExcel.Instance.ReadRangeV(ws.Range("C3")))
+        Assert.Equal("42", AddinHelper.OpExcel.Instance.ReadRangeV(ws.Range("B2")))
     End Sub
 
     ''' <summary>
-    ''' Serves one text on 127.0.0.1 and returns its address.
+    ''' Serves one text on 127.0.0.1, to one request, and returns its address.
     ''' </summary>
     Friend Shared Function ServeText(body As String) As String
-        Dim port As Integer = New Random().Next(20000, 40000)
-        Dim listener As New Net.HttpListener()
-        listener.Prefixes.Add("http://127.0.0.1:" & port & "/")
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         Threading.Tasks.Task.Run(Sub()
-                                     Dim ctx = listener.GetContext()
-                                     Dim data = Text.Encoding.Default.GetBytes(body)
-                                     ctx.Response.ContentLength64 = data.Length
-                                     ctx.Response.OutputStream.Write(data, 0, data.Length)
-                                     ctx.Response.Close()
+                                     Using client = listener.AcceptTcpClient(), stream = client.GetStream()
+                                         Dim request(4095) As Byte
+                                         stream.Read(request, 0, request.Length)
+                                         Dim data = Text.Encoding.Default.GetBytes(body)
+                                         Dim head = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: " & data.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+                                         stream.Write(head, 0, head.Length)
+                                         stream.Write(data, 0, data.Length)
+                                     End Using
                                      listener.Stop()
                                  End Sub)
-        Return "http://127.0.0.1:" & port & "/global.txt"
+        Return "http://127.0.0.1:" & CType(listener.LocalEndpoint, Net.IPEndPoint).Port & "/global.txt"
     End Function
 
     <Fact>
     Public Sub GetUrlText_ReadsTheServedTextOrReportsTheFailure()
         Dim text As String = "", errMsg As String = ""
-        Assert.True(New WebConfigText().GetUrlText(ServeText("version=1.4.0"), text, errMsg))
+        Assert.True(New AddinHelper.WebConfigText().GetUrlText(ServeText("version=1.4.0"), text, errMsg))
         Assert.Equal("version=1.4.0", text)
 
-        Assert.False(New WebConfigText().GetUrlText("http://127.0.0.1:1/global.txt", text, errMsg))
+        Assert.False(New AddinHelper.WebConfigText().GetUrlText("http://127.0.0.1:1/global.txt", text, errMsg))
         Assert.StartsWith("未能与服务器建立连接!", errMsg)
         Assert.Equal("version=1.4.0", text)
     End Sub

@@ -58,7 +58,7 @@ Friend Module Comm
     ''' Counts bytes in the system ANSI code page, so a double-byte character counts as 2.
     ''' </summary>
     Public Function vbstrlen(ByVal s As String) As Long
-        Return Text.Encoding.Default.GetByteCount(s)
+        Return System.Text.Encoding.Default.GetByteCount(s)
     End Function
 
     Public Sub PR(dbgOutput As String)

@@ -10,12 +10,22 @@ Namespace Microsoft.Office.Interop.Excel
         Friend m_activeWorkbook As Workbook
         Friend m_selection As Range
 
+        ' Plain state, as the add-in's EnFast saves and restores it.
+        Public Property Calculation As XlCalculation = XlCalculation.xlCalculationAutomatic
+        Public Property EnableEvents As Boolean = True
+        Public Property ScreenUpdating As Boolean = True
+        Public Property DisplayStatusBar As Boolean = True
+        Public Property DisplayAlerts As Boolean = True
+
+        Public Event SheetSelectionChange(Sh As Object, Target As Range)
+
         ''' <summary>
         ''' A new Excel starts with one workbook and becomes the running one that GetObject finds.
         ''' </summary>
         Public Sub New()
             Workbooks = New Workbooks(Me)
             Workbooks.Add()
+            m_selection = ActiveSheet.Range("A1")
             s_running = Me
         End Sub
 
@@ -48,6 +58,41 @@ Namespace Microsoft.Office.Interop.Excel
                 Return m_selection
             End Get
         End Property
+
+        ''' <summary>
+        ''' The top-left cell of the selection.
+        ''' </summary>
+        Public ReadOnly Property ActiveCell As Range
+            Get
+                Return m_selection(1, 1)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Makes a range the selection and tells the handlers of SheetSelectionChange.
+        ''' </summary>
+        Friend Sub SelectRange(r As Range)
+            m_selection = r
+            RaiseEvent SheetSelectionChange(r.Worksheet, r)
+        End Sub
+
+        ''' <summary>
+        ''' The cells that all the ranges share, or Nothing where they share none.
+        ''' </summary>
+        Public Function Intersect(Arg1 As Range, Arg2 As Range) As Range
+            If Arg1 Is Nothing OrElse Arg2 Is Nothing Then Return Nothing
+            Dim parts As New List(Of Range)
+            For Each a As Range In Arg1.Areas
+                For Each b As Range In Arg2.Areas
+                    Dim r1 = Math.Max(a.Row1, b.Row1), c1 = Math.Max(a.Col1, b.Col1)
+                    Dim r2 = Math.Min(a.Row2, b.Row2), c2 = Math.Min(a.Col2, b.Col2)
+                    If r1 <= r2 AndAlso c1 <= c2 Then parts.Add(New Range(a.Worksheet, r1, c1, r2, c2))
+                Next
+            Next
+            If parts.Count = 0 Then Return Nothing
+            If parts.Count = 1 Then Return parts(0)
+            Return New Range(parts)
+        End Function
 
         ''' <summary>
         ''' Type 8 asks for an address and returns that range of the active sheet; any other type

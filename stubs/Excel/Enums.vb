@@ -11,4 +11,10 @@ Namespace Microsoft.Office.Interop.Excel
         xlToRight = -4161
         xlUp = -4162
     End Enum
+
+    Public Enum XlCalculation
+        xlCalculationAutomatic = -4105
+        xlCalculationManual = -4135
+        xlCalculationSemiautomatic = 2
+    End Enum
 End Namespace

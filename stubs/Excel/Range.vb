@@ -238,10 +238,17 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         ''' <summary>
+        ''' The same-sized block moved by the given rows and columns.
+        ''' </summary>
+        Public Function Offset(Optional RowOffset As Integer = 0, Optional ColumnOffset As Integer = 0) As Range
+            Return New Range(m_sheet, Row1 + RowOffset, Col1 + ColumnOffset, Row2 + RowOffset, Col2 + ColumnOffset)
+        End Function
+
+        ''' <summary>
         ''' Makes the range Excel's selection.
         ''' </summary>
         Public Function [Select]() As Object
-            Application.m_selection = Me
+            Application.SelectRange(Me)
             Return True
         End Function
     End Class

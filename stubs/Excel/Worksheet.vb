@@ -60,6 +60,18 @@ Namespace Microsoft.Office.Interop.Excel
             Return {CInt(m.Groups(2).Value), col}
         End Function
 
+        ''' <summary>
+        ''' The block from the first to the last cell that holds a value; A1 on an empty sheet.
+        ''' </summary>
+        Public ReadOnly Property UsedRange As Range
+            Get
+                Dim used = m_cells.Where(Function(kv) kv.Value.Value IsNot Nothing).Select(Function(kv) kv.Key - 1).ToList()
+                If used.Count = 0 Then Return New Range(Me, 1, 1, 1, 1)
+                Return New Range(Me, CInt(used.Min(Function(k) k \ MaxColumns)) + 1, CInt(used.Min(Function(k) k Mod MaxColumns)) + 1,
+                                 CInt(used.Max(Function(k) k \ MaxColumns)) + 1, CInt(used.Max(Function(k) k Mod MaxColumns)) + 1)
+            End Get
+        End Property
+
         Public Sub Activate()
             Parent.m_activeSheet = Me
             Parent.Activate()
