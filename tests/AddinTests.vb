@@ -81,11 +81,14 @@ Public Class AddinTests
         Assert.False(reg.isInProbation())
 
         OutOfTrial(Sub()
+                       Sheet().Range("A1").Value = 5
                        Sheet().Range("A1").Select()
                        Host.Instance().Click("tb_EasyInput")
-                       Assert.Single(OpenForms().OfType(Of Buy_Form)())
+                       Host.Instance().Click("btn_FormatNum")
+                       Assert.Equal(2, OpenForms().OfType(Of Buy_Form)().Count())
                        Assert.False(EasyInput.isEasyInputEnabled())
                        Assert.Null(EasyInput.g_EasyInputDlg)
+                       Assert.Equal("General", Sheet().Range("A1").NumberFormat)
                    End Sub)
         Assert.True(AuditReg.g_isInProbation)
     End Sub

@@ -24,6 +24,59 @@ Public Class Ribbon
         Return False
     End Function
 
+    ''' <summary>
+    ''' The slot of a slot button: the digits that end its id, so "btn_FastInput3" is slot 3.
+    ''' </summary>
+    Private Function SlotOf(ByVal control As Microsoft.Office.Core.IRibbonControl) As Integer
+        Return CInt(Text.RegularExpressions.Regex.Match(control.Id, "[0-9]+$").Value)
+    End Function
+
+    Public Sub btn_FastInput_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If ToolPermitted() Then btn_FastInput(SlotOf(control))
+    End Sub
+
+    Public Function btn_FastInput_GetLabel(ByVal control As Microsoft.Office.Core.IRibbonControl) As String
+        Return btn_FastInput_RetLabel(SlotOf(control))
+    End Function
+
+    Public Function btn_FastInput_GetVisible(ByVal control As Microsoft.Office.Core.IRibbonControl) As Boolean
+        Return btn_FastInput_RetVisible(SlotOf(control))
+    End Function
+
+    Public Sub btn_FastFmt_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If ToolPermitted() Then btn_FastFmt(SlotOf(control))
+    End Sub
+
+    Public Function btn_FastFmt_GetLabel(ByVal control As Microsoft.Office.Core.IRibbonControl) As String
+        Return btn_FastFmt_RetLabel(SlotOf(control))
+    End Function
+
+    Public Function btn_FastFmt_GetVisible(ByVal control As Microsoft.Office.Core.IRibbonControl) As Boolean
+        Return btn_FastFmt_RetVisible(SlotOf(control))
+    End Function
+
+    Public Function g_udf_GetVisible(ByVal control As Microsoft.Office.Core.IRibbonControl) As Boolean
+        Return FastInputGroup_RetVisible()
+    End Function
+
+    Public Sub btn_Input_set_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If Not ToolPermitted() Then Return
+        btn_Input_set()
+        RefreshGroupInput()
+    End Sub
+
+    Public Sub btn_FormatNum_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If ToolPermitted() Then btn_FormatNum()
+    End Sub
+
+    Public Sub btn_FormatNum_currence_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If ToolPermitted() Then btn_FormatNum_currence()
+    End Sub
+
+    Public Sub btn_FormatNum_date_Click(ByVal control As Microsoft.Office.Core.IRibbonControl)
+        If ToolPermitted() Then btn_FormatNum_date()
+    End Sub
+
     Public Sub tb_EasyInput_Click(ByVal control As Microsoft.Office.Core.IRibbonControl, ByVal pressed As Boolean)
         If Not ToolPermitted() Then Return
         If pressed Then

@@ -17,4 +17,8 @@ Public Class ThisAddIn
         Return New Ribbon()
     End Function
 
+    Protected Overrides Function RequestComAddInAutomationService() As Object
+        Return New AddInUtilities()
+    End Function
+
 End Class

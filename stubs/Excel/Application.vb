@@ -94,6 +94,30 @@ Namespace Microsoft.Office.Interop.Excel
             Return New Range(parts)
         End Function
 
+        Private m_undoProcedure As String
+
+        ''' <summary>
+        ''' Names the procedure that Excel's next Undo runs.
+        ''' </summary>
+        Public Sub OnUndo(Text As String, Procedure As String)
+            m_undoProcedure = Procedure
+        End Sub
+
+        ''' <summary>
+        ''' Runs the procedure that OnUndo named, on the automation objects of the connected COM
+        ''' add-ins that have it, once.
+        ''' </summary>
+        Public Sub Undo()
+            Dim procedure As String = m_undoProcedure
+            m_undoProcedure = Nothing
+            If procedure Is Nothing Then Return
+            For Each addin As COMAddIn In CType(COMAddIns, COMAddIns).m_list.Values
+                If addin.Connect AndAlso addin.Object IsNot Nothing AndAlso addin.Object.GetType().GetMethod(procedure) IsNot Nothing Then
+                    CallByName(addin.Object, procedure, CallType.Method)
+                End If
+            Next
+        End Sub
+
         ''' <summary>
         ''' Type 8 asks for an address and returns that range of the active sheet; any other type
         ''' returns the text typed. Cancel (an empty answer) returns False, as Excel does.

@@ -1,7 +1,7 @@
 ' Stand-in for Office's COM add-in list of a running Excel, reached late-bound as Excel's is.
 Namespace Microsoft.Office.Interop.Excel
     Public Class COMAddIns
-        Private ReadOnly m_list As New Dictionary(Of String, COMAddIn)(StringComparer.OrdinalIgnoreCase)
+        Friend ReadOnly m_list As New Dictionary(Of String, COMAddIn)(StringComparer.OrdinalIgnoreCase)
 
         ''' <summary>
         ''' The add-in of that ProgId, listed (connected) on its first call.

@@ -17,4 +17,15 @@ Namespace Microsoft.Office.Interop.Excel
         xlCalculationManual = -4135
         xlCalculationSemiautomatic = 2
     End Enum
+
+    Public Enum XlBordersIndex
+        xlDiagonalDown = 5
+        xlDiagonalUp = 6
+        xlEdgeLeft = 7
+        xlEdgeTop = 8
+        xlEdgeBottom = 9
+        xlEdgeRight = 10
+        xlInsideVertical = 11
+        xlInsideHorizontal = 12
+    End Enum
 End Namespace

@@ -144,6 +144,63 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
+        Friend Function GetProp(key As String) As Object
+            Dim c As Cell = TopLeft(False)
+            If c Is Nothing Then c = New Cell()
+            Return c.GetProp(key)
+        End Function
+
+        Friend Sub SetProp(key As String, value As Object)
+            For Each cel As Range In EachCell()
+                cel.TopLeft(True).Props(key) = value
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' An RGB colour; its ColorIndex becomes the nearest palette colour's, as in Excel.
+        ''' </summary>
+        Friend Sub SetColor(prefix As String, color As Long)
+            Dim dist = Function(a As Long, b As Long) Math.Abs((a And 255) - (b And 255)) + Math.Abs((a >> 8 And 255) - (b >> 8 And 255)) + Math.Abs((a >> 16 And 255) - (b >> 16 And 255))
+            Dim nearest As Integer = Enumerable.Range(0, Cell.Palette.Length).OrderBy(Function(i) dist(Cell.Palette(i), color)).First()
+            SetProp(prefix & ".Color", color)
+            SetProp(prefix & ".ColorIndex", nearest + 1)
+        End Sub
+
+        ''' <summary>
+        ''' A palette colour, or automatic (-4105: black) or none (-4142: white, as Excel reports).
+        ''' </summary>
+        Friend Sub SetColorIndex(prefix As String, index As Integer)
+            SetProp(prefix & ".ColorIndex", index)
+            SetProp(prefix & ".Color", If(index = -4142, 16777215L, If(index > 0 AndAlso index <= Cell.Palette.Length, Cell.Palette(index - 1), 0L)))
+        End Sub
+
+        Public ReadOnly Property Font As Font
+            Get
+                Return New Font(Me)
+            End Get
+        End Property
+
+        Public ReadOnly Property Interior As Interior
+            Get
+                Return New Interior(Me)
+            End Get
+        End Property
+
+        Public ReadOnly Property Borders(Index As XlBordersIndex) As Border
+            Get
+                Return New Border(Me, Index)
+            End Get
+        End Property
+
+        Public Property NumberFormat As Object
+            Get
+                Return GetProp("NumberFormat")
+            End Get
+            Set(value As Object)
+                SetProp("NumberFormat", CStr(value))
+            End Set
+        End Property
+
         ''' <summary>
         ''' Merges the range into one area, keeping the top-left value, as Excel does.
         ''' </summary>

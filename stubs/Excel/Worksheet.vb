@@ -89,9 +89,27 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     ''' <summary>
-    ''' One cell's content.
+    ''' One cell's content: its value and the formats set on it (by name, e.g. "Font.Bold").
     ''' </summary>
     Friend Class Cell
         Public Value As Object
+        Public ReadOnly Props As New Dictionary(Of String, Object)
+
+        ''' <summary>A new cell's formats, as Excel's; "Border.*" stands for each border.</summary>
+        Public Shared ReadOnly Defaults As New Dictionary(Of String, Object) From {
+            {"Font.Name", "Calibri"}, {"Font.Size", 11.0}, {"Font.Bold", False}, {"Font.Italic", False},
+            {"Font.Underline", -4142}, {"Font.Color", 0L}, {"Font.ColorIndex", -4105},
+            {"Interior.Color", 16777215L}, {"Interior.ColorIndex", -4142}, {"NumberFormat", "General"},
+            {"Border.LineStyle", -4142}, {"Border.Weight", 2}, {"Border.Color", 0L}, {"Border.ColorIndex", -4105}}
+
+        ''' <summary>Excel's first eight palette colours, by ColorIndex 1 to 8.</summary>
+        Public Shared ReadOnly Palette() As Long = {0, 16777215, 255, 65280, 16711680, 65535, 16711935, 16776960}
+
+        Public Function GetProp(key As String) As Object
+            Dim v As Object = Nothing
+            If Props.TryGetValue(key, v) Then Return v
+            If key.StartsWith("Border") Then key = "Border" & key.Substring(key.IndexOf("."c))
+            Return Defaults(key)
+        End Function
     End Class
 End Namespace

@@ -1,6 +1,7 @@
 ' The host example: plays Excel's part and no more. It makes the stand-in Excel with a workbook,
 ' starts the licence stand-in, loads the add-in as the VSTO runtime does, registers its automation
-' object as COM add-in "Audit", loads its ribbon, and then runs typed commands (see Execute).
+' object as COM add-in "Audit", loads its ribbon, and then runs typed commands (see Execute); the
+' add-in's dialogs show under Xvfb as windows.
 Namespace ExcelHost
     Public Class Host
         Implements IServiceProvider, Microsoft.Office.Core.IRibbonUI
@@ -100,17 +101,21 @@ Namespace ExcelHost
                         If(e.Name.LocalName = "toggleButton", vbTab & If(CBool(Ask(e, "pressed", False)), "pressed", "not pressed"), "")))
                 Case "show"
                     Return String.Join(vbLf, sheet.Range(words(1)).Cast(Of Excel.Range)().Select(Function(c) c.Address(False, False) & vbTab & Describe(c)))
+                Case "undo"
+                    Excel.Undo()
                 Case "quit"
                     AddIn.RuntimeShutdown()
                 Case Else
-                    Return "Commands: set A1 text, select A1:B3, click <control id>, ribbon, show A1:C3, quit"
+                    Return "Commands: set A1 text, select A1:B3, click <control id>, ribbon, undo, show A1:C3, quit"
             End Select
             Return ""
         End Function
 
         Private Shared Function Describe(c As Excel.Range) As String
             Dim v As Object = c.Value
-            Return If(v Is Nothing, "(empty)", """" & v.ToString() & """")
+            Return If(v Is Nothing, "(empty)", """" & v.ToString() & """") & vbTab & "format " & c.NumberFormat &
+                vbTab & "font " & c.Font.Name & " " & c.Font.Size & If(c.Font.Bold, " bold", "") & If(c.Font.Italic, " italic", "") &
+                " colour " & c.Font.Color & vbTab & "fill " & c.Interior.Color
         End Function
 
         ''' <summary>
