@@ -15,9 +15,10 @@ Public Class Ribbon
     End Sub
 
     ''' <summary>
-    ''' A tool runs only while registered or in the trial; otherwise the purchase form shows.
+    ''' A tool (on the ribbon or a hotkey) runs only while registered or in the trial; otherwise the
+    ''' purchase form shows.
     ''' </summary>
-    Private Function ToolPermitted() As Boolean
+    Friend Shared Function ToolPermitted() As Boolean
         If g_isReg Or g_isInProbation Then Return True
         Dim dlg As New Buy_Form()
         dlg.Show()

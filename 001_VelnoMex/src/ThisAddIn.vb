@@ -7,10 +7,12 @@ Public Class ThisAddIn
         ExcelBooksEvents = New BooksEvent(xlApp)
         AuditReg.ReCheckReg()
         EasyInput_Init()
+        InitRegKey()
     End Sub
 
     Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shutdown
         EasyInput_Stop()
+        StopRegKey()
     End Sub
 
     Protected Overrides Function CreateRibbonExtensibilityObject() As Microsoft.Office.Core.IRibbonExtensibility

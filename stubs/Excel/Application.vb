@@ -19,6 +19,26 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Event SheetSelectionChange(Sh As Object, Target As Range)
 
+        ''' <summary>Excel's main window: the host gives it one.</summary>
+        Public Property Hwnd As Integer
+        Public Property WindowState As XlWindowState = XlWindowState.xlMaximized
+        ''' <summary>The range that Copy marked, while CutCopyMode is on.</summary>
+        Friend m_copied As Range
+        Private m_cutCopyMode As XlCutCopyMode
+
+        ''' <summary>
+        ''' xlCopy or xlCut while a range is marked for pasting; setting False (0) clears the mark.
+        ''' </summary>
+        Public Property CutCopyMode As XlCutCopyMode
+            Get
+                Return m_cutCopyMode
+            End Get
+            Set(value As XlCutCopyMode)
+                m_cutCopyMode = value
+                If value = 0 Then m_copied = Nothing
+            End Set
+        End Property
+
         ''' <summary>
         ''' A new Excel starts with one workbook and becomes the running one that GetObject finds.
         ''' </summary>

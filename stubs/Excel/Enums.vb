@@ -28,4 +28,26 @@ Namespace Microsoft.Office.Interop.Excel
         xlInsideVertical = 11
         xlInsideHorizontal = 12
     End Enum
+
+    Public Enum XlWindowState
+        xlMaximized = -4137
+        xlMinimized = -4140
+        xlNormal = -4143
+    End Enum
+
+    Public Enum XlCutCopyMode
+        xlCopy = 1
+        xlCut = 2
+    End Enum
+
+    Public Enum XlPasteType
+        xlPasteAll = -4104
+        xlPasteFormats = -4122
+        xlPasteValues = -4163
+        xlPasteValuesAndNumberFormats = 12
+    End Enum
+
+    Public Enum XlPasteSpecialOperation
+        xlPasteSpecialOperationNone = -4142
+    End Enum
 End Namespace

@@ -302,6 +302,40 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         ''' <summary>
+        ''' Marks the range for pasting, as Ctrl+C does.
+        ''' </summary>
+        Public Function Copy() As Object
+            Application.m_copied = Me
+            Application.CutCopyMode = XlCutCopyMode.xlCopy
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Pastes the marked range at this range's top-left cell: its values, its number formats,
+        ''' its other formats, as the paste type says.
+        ''' </summary>
+        Public Function PasteSpecial(Optional Paste As XlPasteType = XlPasteType.xlPasteAll,
+                                     Optional Operation As XlPasteSpecialOperation = XlPasteSpecialOperation.xlPasteSpecialOperationNone,
+                                     Optional SkipBlanks As Object = Nothing, Optional Transpose As Object = Nothing) As Object
+            Dim src As Range = Application.m_copied
+            If src Is Nothing Then Throw New InvalidOperationException("Nothing is marked for pasting.")
+            Dim values As Boolean = Paste <> XlPasteType.xlPasteFormats
+            Dim numberFormats As Boolean = Paste <> XlPasteType.xlPasteValues
+            Dim others As Boolean = Paste = XlPasteType.xlPasteAll OrElse Paste = XlPasteType.xlPasteFormats
+            For Each cel As Range In src
+                Dim from As Cell = cel.TopLeft(False)
+                If from Is Nothing Then from = New Cell()
+                Dim dest As Cell = m_sheet.CellAt(Row1 + cel.Row1 - src.Row1, Col1 + cel.Col1 - src.Col1, True)
+                If values Then dest.Value = from.Value
+                For Each kv In from.Props
+                    If If(kv.Key = "NumberFormat", numberFormats, others) Then dest.Props(kv.Key) = kv.Value
+                Next
+                If numberFormats AndAlso Not from.Props.ContainsKey("NumberFormat") Then dest.Props.Remove("NumberFormat")
+            Next
+            Return True
+        End Function
+
+        ''' <summary>
         ''' Makes the range Excel's selection.
         ''' </summary>
         Public Function [Select]() As Object

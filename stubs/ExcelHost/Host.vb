@@ -7,6 +7,8 @@ Namespace ExcelHost
         Implements IServiceProvider, Microsoft.Office.Core.IRibbonUI
 
         Public ReadOnly Excel As New Excel.Application()
+        ''' <summary>Excel's main window, the active one.</summary>
+        Public ReadOnly ExcelWindow As New Windows.Forms.Form() With {.Text = "Excel"}
         Public ReadOnly AddIn As Microsoft.Office.Tools.AddInBase
         Public ReadOnly Ribbon As Object
         Public ReadOnly RibbonXml As XDocument
@@ -20,7 +22,12 @@ Namespace ExcelHost
             Return s_instance
         End Function
 
+        Private Declare Function SetActiveWindow Lib "user32" (ByVal hWnd As Integer) As Integer
+        Private Declare Function HotKeyOwner Lib "user32" (ByVal modifiers As Integer, ByVal vk As Integer, ByRef id As Integer) As IntPtr
+
         Private Sub New()
+            Excel.Hwnd = ExcelWindow.Handle.ToInt32()
+            SetActiveWindow(Excel.Hwnd)
             LicenceServer.Start()
             Dim asm = Reflection.Assembly.LoadFrom(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VelnoMex.dll"))
             AddIn = Activator.CreateInstance(asm.GetType("VelnoMex.ThisAddIn"), New Microsoft.Office.Tools.Excel.ApplicationFactory(), Me)
@@ -81,6 +88,29 @@ Namespace ExcelHost
         End Sub
 
         ''' <summary>
+        ''' Presses a key such as "Ctrl+D" or "Ctrl+Shift+F5": as Windows does, WM_HOTKEY goes to the
+        ''' window that registered it. False when no window holds the key.
+        ''' </summary>
+        Public Function PressKey(keys As String) As Boolean
+            Dim modifiers As Integer = 0, vk As Integer = 0
+            For Each part As String In keys.ToUpper().Split("+"c).Select(Function(p) p.Trim())
+                Select Case part
+                    Case "ALT" : modifiers = modifiers Or 1
+                    Case "CTRL" : modifiers = modifiers Or 2
+                    Case "SHIFT" : modifiers = modifiers Or 4
+                    Case Else : vk = If(part.Length > 1 AndAlso part(0) = "F"c, &H70 + CInt(part.Substring(1)) - 1, AscW(part(0)))
+                End Select
+            Next
+            Dim id As Integer = 0
+            Dim owner As IntPtr = HotKeyOwner(modifiers, vk, id)
+            If owner = IntPtr.Zero Then Return False
+            Dim msg = Windows.Forms.Message.Create(owner, &H312, New IntPtr(id), New IntPtr(vk << 16 Or modifiers))
+            GetType(Windows.Forms.Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(Windows.Forms.Control.FromHandle(owner), {msg})
+            Return True
+        End Function
+
+        ''' <summary>
         ''' One typed command; returns what it shows.
         ''' </summary>
         Public Function Execute(line As String) As String
@@ -101,12 +131,16 @@ Namespace ExcelHost
                         If(e.Name.LocalName = "toggleButton", vbTab & If(CBool(Ask(e, "pressed", False)), "pressed", "not pressed"), "")))
                 Case "show"
                     Return String.Join(vbLf, sheet.Range(words(1)).Cast(Of Excel.Range)().Select(Function(c) c.Address(False, False) & vbTab & Describe(c)))
+                Case "copy"
+                    sheet.Range(words(1)).Copy()
+                Case "key"
+                    If Not PressKey(words(1)) Then Return "No window holds " & words(1)
                 Case "undo"
                     Excel.Undo()
                 Case "quit"
                     AddIn.RuntimeShutdown()
                 Case Else
-                    Return "Commands: set A1 text, select A1:B3, click <control id>, ribbon, undo, show A1:C3, quit"
+                    Return "Commands: set A1 text, select A1:B3, copy A1:B2, click <control id>, key Ctrl+D, ribbon, undo, show A1:C3, quit"
             End Select
             Return ""
         End Function
