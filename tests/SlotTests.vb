@@ -169,7 +169,7 @@ Public Class SlotTests
     <Fact>
     Public Sub NumberFormats_StoredOrDefault_WithinTheUsedRange()
         Dim h = Host.Instance()
-        Dim s As Excel.Worksheet = h.Excel.ActiveWorkbook.Application.Workbooks.Add().ActiveSheet
+        Dim s As Excel.Worksheet = h.Excel.Workbooks.Add().ActiveSheet
         Try
             s.Range("B2").Value = 1234.5
             s.Range("B3").Value = 7

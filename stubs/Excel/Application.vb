@@ -175,12 +175,6 @@ Namespace Microsoft.Office.Interop.Excel
             Return wb
         End Function
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return m_list.Count
-            End Get
-        End Property
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return m_list.GetEnumerator()
         End Function
@@ -189,21 +183,13 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Workbook
         Public ReadOnly Property Application As Application
         Public ReadOnly Property FullName As String
-        Public ReadOnly Property Worksheets As New List(Of Worksheet)
         Friend m_activeSheet As Worksheet
 
         Friend Sub New(app As Application, fullName As String)
             Application = app
             Me.FullName = fullName
-            m_activeSheet = New Worksheet(Me, "Sheet1")
-            Worksheets.Add(m_activeSheet)
+            m_activeSheet = New Worksheet(Me)
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return IO.Path.GetFileName(FullName.Replace("\", "/"))
-            End Get
-        End Property
 
         Public ReadOnly Property ActiveSheet As Object
             Get

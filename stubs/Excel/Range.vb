@@ -239,7 +239,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        Public Shared Function ColumnName(col As Integer) As String
+        Private Shared Function ColumnName(col As Integer) As String
             Dim s As String = ""
             While col > 0
                 s = ChrW(65 + (col - 1) Mod 26) & s

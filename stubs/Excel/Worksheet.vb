@@ -5,13 +5,11 @@ Namespace Microsoft.Office.Interop.Excel
         Public Const MaxColumns As Integer = 16384
 
         Public ReadOnly Property Parent As Workbook
-        Public Property Name As String
         Private ReadOnly m_cells As New Dictionary(Of Long, Cell)
         Friend ReadOnly m_merged As New List(Of Range)
 
-        Friend Sub New(wb As Workbook, name As String)
+        Friend Sub New(wb As Workbook)
             Parent = wb
-            Me.Name = name
         End Sub
 
         Public ReadOnly Property Application As Application
