@@ -155,6 +155,7 @@ Public Class SlotTests
         Input_SaveSetting(vList, fmtList)
         Automation().ImportData()
 
+        s.Range("L1").Font.Color = 33023
         h.Execute("select K1:L1")
         h.Click("btn_FastFmt2")
         Dim r = s.Range("L1")
@@ -162,7 +163,7 @@ Public Class SlotTests
         Assert.Equal({1, -4138, 16711680L}, {r.Borders(9).LineStyle, r.Borders(9).Weight, r.Borders(9).Color})
 
         h.Execute("undo")
-        Assert.Equal({"Calibri", 11.0, False, 0L, 16777215L, "General"}, {r.Font.Name, r.Font.Size, r.Font.Bold, r.Font.Color, r.Interior.Color, r.NumberFormat})
+        Assert.Equal({"Calibri", 11.0, False, 33023L, 16777215L, "General"}, {r.Font.Name, r.Font.Size, r.Font.Bold, r.Font.Color, r.Interior.Color, r.NumberFormat})
         Assert.Equal(-4142, r.Borders(9).LineStyle)
     End Sub
 
