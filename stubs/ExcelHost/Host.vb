@@ -45,9 +45,6 @@ Namespace ExcelHost
         End Function
 
         ' The host asks the callbacks afresh each time it shows the ribbon, so nothing is kept.
-        Private Sub Invalidate() Implements Microsoft.Office.Core.IRibbonUI.Invalidate
-        End Sub
-
         Private Sub InvalidateControl(ControlID As String) Implements Microsoft.Office.Core.IRibbonUI.InvalidateControl
         End Sub
 

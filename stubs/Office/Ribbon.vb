@@ -7,7 +7,6 @@ Namespace Microsoft.Office.Core
 
     ''' <summary>Office's side, handed to the markup's onLoad callback.</summary>
     Public Interface IRibbonUI
-        Sub Invalidate()
         Sub InvalidateControl(ControlID As String)
     End Interface
 
