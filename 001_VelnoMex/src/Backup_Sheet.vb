@@ -64,40 +64,7 @@ Module Backup_Sheet
             If m_bakType = BakType.RngValue Then
                 c.Value = m_bakCells(i)
             Else
-                Dim fmt As InputFmt = m_bakCells(i)
-                ' Automatic and none (-4105, -4142) are put back by index, any other colour by RGB, so
-                ' that a colour between the palette's comes back as it was.
-                With c.Font
-                    .Name = fmt.name
-                    .Size = fmt.Size
-                    .Bold = fmt.Bold
-                    .Italic = fmt.Italic
-                    .Underline = fmt.Underline
-                    If fmt.ColorIndex = -4105 Or fmt.ColorIndex = -4142 Then
-                        .ColorIndex = fmt.ColorIndex
-                    Else
-                        .Color = fmt.Color
-                    End If
-                End With
-                If fmt.BkColorIndex = -4105 Or fmt.BkColorIndex = -4142 Then
-                    c.Interior.ColorIndex = fmt.BkColorIndex
-                Else
-                    c.Interior.Color = fmt.BkColor
-                End If
-                c.NumberFormat = fmt.NumberFormat
-                For Each bd As InputFmt_Border In fmt.borderList
-                    With c.Borders(bd.BorderIndex)
-                        .LineStyle = bd.lineStyle
-                        If bd.lineStyle <> -4142 Then
-                            .Weight = bd.weight
-                            If bd.colorIndex = -4105 Or bd.colorIndex = -4142 Then
-                                .ColorIndex = bd.colorIndex
-                            Else
-                                .Color = bd.color
-                            End If
-                        End If
-                    End With
-                Next
+                Fmt_Apply(c, m_bakCells(i))
             End If
             i += 1
         Next

@@ -253,6 +253,20 @@ Module FastInput
         End If
 
 
+        Fmt_Apply(rng, fmt)
+
+        If Backup_Sheet.g_EnableUndo = True Then
+            Backup_Sheet.Backup_DoOK("自定义格式")
+        End If
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Puts a format (font, fill, number format, borders) on the range.
+    ''' </summary>
+    Public Sub Fmt_Apply(ByVal rng As Excel.Range, ByVal fmt As InputFmt)
+        On Error Resume Next
         With rng.Font
             .Name = fmt.name
             .Size = fmt.Size
@@ -295,12 +309,6 @@ Module FastInput
                 End If
             End With
         Next
-
-        If Backup_Sheet.g_EnableUndo = True Then
-            Backup_Sheet.Backup_DoOK("自定义格式")
-        End If
-
-
     End Sub
 
 
