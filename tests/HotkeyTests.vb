@@ -116,12 +116,12 @@ Public Class HotkeyTests
         SaveSetting("Audit", "Paste", "FSMOD", "alt shift")
         SaveSetting("Audit", "Paste", "VK", "116")
         Paste_ReadKC(kc)
-        Assert.Equal("Ctrl + Shift + Alt + F5", Kc2Text(kc))
+        Assert.Equal("Shift + Alt + F5", Kc2Text(kc))
 
         Dim saved As New KeyCombine With {.isControl = False, .isShift = True, .nkey = &H37}
         HL_SaveKC(saved)
         HL_ReadKC(kc)
-        Assert.Equal({True, True, False, 55L}, {kc.isControl, kc.isShift, kc.isAlt, kc.nkey})
+        Assert.Equal({False, True, False, 55L}, {kc.isControl, kc.isShift, kc.isAlt, kc.nkey})
 
         Dim enable As Boolean, colour As Long = 1
         HL_SaveSetting(True, 255)

@@ -127,6 +127,7 @@ Module RegKeyBoard
         If Not IsNumeric(n) Then
             Return
         End If
+        kc.isControl = False
 
         ' Modifiers match by case-insensitive substring, so the "Ctrl Shift Alt " text written by
         ' HL_SaveKC reads back in any order.
@@ -221,6 +222,7 @@ Module RegKeyBoard
         If Not IsNumeric(n) Then
             Return
         End If
+        kc.isControl = False
 
         If ctrl.ToUpper.IndexOf("CTRL") >= 0 Then
             kc.isControl = True
