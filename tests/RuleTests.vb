@@ -73,4 +73,30 @@ Public Class RuleTests
         Assert.Equal("银行存款,应收账款", pz.GetOpp("贷"))
         Assert.Equal("", pz.GetOpp("平"))
     End Sub
+
+    ''' <summary>
+    ''' Runs CmdExecute with a cmd.exe on the PATH that hands its command to sh, as Windows' own runs it.
+    ''' </summary>
+    Private Shared Function CmdExecuteWithin(command As String, seconds As Integer, limit As TimeSpan) As String
+        Dim dir = Path.Combine(Path.GetTempPath(), "velnomex-cmd")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "cmd.exe"), "#!/bin/sh" & vbLf & "shift" & vbLf & "exec sh -c ""$*""" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(dir, "cmd.exe")).WaitForExit()
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", dir & ":" & oldPath)
+        Try
+            Dim run = Threading.Tasks.Task.Run(Function() CmdExec.CmdExecute(command, seconds))
+            Assert.True(run.Wait(limit), "CmdExecute did not return within " & limit.ToString())
+            Return run.Result
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub CmdExecute_ReadsAllOfALongOutput_AndStopsWaitingAfterTheTimeoutInSeconds()
+        Assert.Equal(String.Join(vbLf, Enumerable.Range(1, 30000)) & vbLf, CmdExecuteWithin("seq 1 30000", 0, TimeSpan.FromSeconds(20)))
+        Assert.Equal("done" & vbLf, CmdExecuteWithin("sleep 1; echo done", 5, TimeSpan.FromSeconds(20)))
+        Assert.Equal("", CmdExecuteWithin("sleep 30", 1, TimeSpan.FromSeconds(10)))
+    End Sub
 End Class

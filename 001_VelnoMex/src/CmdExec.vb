@@ -15,14 +15,16 @@ Module CmdExec
         Try
 
             If myProcess.Start() Then
+                ' The output is read while the command runs, so a full pipe never holds it up.
+                Dim output = myProcess.StandardOutput.ReadToEndAsync()
                 ' 2)设置命令执行的超时时间,如果到达该时间点，CMD还未执行完，那么，就不等它了，因为可能是死循环
                 If seconds = 0 Then
                     myProcess.WaitForExit()
                 Else
-                    myProcess.WaitForExit(seconds)
+                    myProcess.WaitForExit(seconds * 1000)
                 End If
 
-                _readToEnd = myProcess.StandardOutput.ReadToEnd()
+                If myProcess.HasExited Then _readToEnd = output.Result
             End If
 
         Catch ex As Exception
