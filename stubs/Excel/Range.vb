@@ -46,12 +46,13 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>
-        ''' The areas of the range, each one block.
+        ''' The areas of the range, each one block, counted from 1 as Excel counts them.
         ''' </summary>
-        Public ReadOnly Property Areas As List(Of Range)
+        Public ReadOnly Property Areas As Areas
             Get
-                If m_parts Is Nothing Then Return New List(Of Range) From {Me}
-                Return m_parts
+                Dim a As New Areas()
+                If m_parts Is Nothing Then a.Add(Me) Else a.AddRange(m_parts)
+                Return a
             End Get
         End Property
 
@@ -342,5 +343,18 @@ Namespace Microsoft.Office.Interop.Excel
             Application.SelectRange(Me)
             Return True
         End Function
+    End Class
+
+    ''' <summary>
+    ''' Stand-in for Excel's Areas: the blocks of a range, where Areas(1) is the first.
+    ''' </summary>
+    Public Class Areas
+        Inherits List(Of Range)
+
+        Default Public Shadows ReadOnly Property Item(Index As Integer) As Range
+            Get
+                Return MyBase.Item(Index - 1)
+            End Get
+        End Property
     End Class
 End Namespace
