@@ -60,6 +60,16 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub Commons_SelectionRanges_TakeAMergedAreaOnceAsAWhole()
+        Dim ws = AddinTests.Sheet()
+        ws.Range("K20:L21").Merge()
+        ws.Range("K20:M21,K23").Select()
+        Dim count As Integer
+        Dim r() As Excel.Range = Comm.getSelectionRanges(count)
+        Assert.Equal({"$K$20:$L$21", "$M$20", "$M$21", "$K$23"}, r.Take(count).Select(Function(c) c.Address()))
+    End Sub
+
+    <Fact>
     Public Sub AuPZ_TwoSidesReportEachOther_AThirdDirectionIsIgnored()
         Dim pz As New auPZ()
         pz.Add("银行存款", "借", 1)

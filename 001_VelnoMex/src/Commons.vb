@@ -38,7 +38,7 @@ Friend Module Comm
                 If cel.MergeCells Then
                     PR("MergeCells " & cel.MergeArea.Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1))
                     ' On a match, the whole merged area is stored as one entry.
-                    If cel.MergeArea.Cells.Offset().Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) = cel.Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) Then
+                    If cel.MergeArea.Cells(1, 1).Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) = cel.Address(ReferenceStyle:=Excel.XlReferenceStyle.xlA1) Then
                         'MergeCells的地址和第一个Cell的成员合并区地址一样。
                         r(i) = cel.MergeArea.Cells.Offset(0, 0)
                         i += 1
