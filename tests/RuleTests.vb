@@ -70,6 +70,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub Commons_CopyFolder_FailsWhenASubfolderCannotBeCopied()
+        Dim root = Path.Combine(Path.GetTempPath(), "velnomex-copy-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(root, "src", "sub"))
+        Assert.True(Comm.CopyFolder(Path.Combine(root, "src"), Path.Combine(root, "copy")))
+        Assert.True(Directory.Exists(Path.Combine(root, "copy", "sub")))
+
+        Directory.CreateDirectory(Path.Combine(root, "blocked"))
+        File.WriteAllText(Path.Combine(root, "blocked", "sub"), "")
+        Assert.False(Comm.CopyFolder(Path.Combine(root, "src"), Path.Combine(root, "blocked")))
+        Directory.Delete(root, True)
+    End Sub
+
+    <Fact>
     Public Sub AuPZ_TwoSidesReportEachOther_AThirdDirectionIsIgnored()
         Dim pz As New auPZ()
         pz.Add("银行存款", "借", 1)

@@ -114,8 +114,8 @@ Friend Module Comm
     ''' <remarks></remarks>
     Public Function CopyFolder(ByVal sPath As String, ByVal dPath As String) As Boolean
         CopyFolder = False
-        ' Existing files are overwritten; an exception returns False and keeps anything already
-        ' copied.
+        ' Existing files are overwritten; an exception, here or in a subfolder, returns False and
+        ' keeps anything already copied.
         Try
             If Not IO.Directory.Exists(dPath) Then
                 IO.Directory.CreateDirectory(dPath)
@@ -126,7 +126,7 @@ Friend Module Comm
             Next
             Dim dDir As New IO.DirectoryInfo(dPath)
             For Each di As IO.DirectoryInfo In sDir.GetDirectories
-                CopyFolder(di.FullName, dPath & "//" & di.Name)
+                If Not CopyFolder(di.FullName, dPath & "//" & di.Name) Then Exit Function
             Next
             CopyFolder = True
         Catch ex As Exception
