@@ -23,10 +23,10 @@ Module AddinHelper
             End With
             ' Start does not wait for the helper to finish; the exit log below follows launch
             ' only.
-            Process.Start(si)
+            Process.Start(si)?.Dispose()
 
         Catch ex As Exception
-
+            Comm.PR("readdin failed: " & ex.Message)
         End Try
         Comm.PR("readdin has exit")
 

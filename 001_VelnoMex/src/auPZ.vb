@@ -102,8 +102,8 @@ Public Class auPZ
     End Sub
 
     ''' <summary>
-    ''' Gives the other side's joined names; an unknown direction or an empty opposite side returns
-    ''' "".
+    ''' Gives the other side's joined names; an empty or unknown direction or an empty opposite side
+    ''' returns "".
     ''' </summary>
     Function GetOpp(ByVal dir As String) As String
         On Error Resume Next
@@ -113,7 +113,7 @@ Public Class auPZ
             If rltDic.ContainsKey(d2) Then
                 GetOpp = rltDic(d2)
             End If
-        ElseIf dir = d2 Then
+        ElseIf dir <> "" AndAlso dir = d2 Then
             If rltDic.ContainsKey(d1) Then
                 GetOpp = rltDic(d1)
             End If
