@@ -16,13 +16,14 @@ Public Class WebConfigText
 
         Do
             Try
-                Dim client As New System.Net.WebClient
-                client.Credentials = System.Net.CredentialCache.DefaultCredentials
-                Dim data() As Byte = client.DownloadData(url)
-                ' Uses the system's default ANSI code page, so non-ASCII text decodes correctly
-                ' only if the file uses it.
-                text = Encoding.Default.GetString(data)
-                Return True
+                Using client As New System.Net.WebClient
+                    client.Credentials = System.Net.CredentialCache.DefaultCredentials
+                    Dim data() As Byte = client.DownloadData(url)
+                    ' Uses the system's default ANSI code page, so non-ASCII text decodes correctly
+                    ' only if the file uses it.
+                    text = Encoding.Default.GetString(data)
+                    Return True
+                End Using
             Catch ex As Exception
                 lastError = ex.Message
                 ' Flushing the DNS cache lets the second attempt resolve the host afresh.

@@ -103,7 +103,7 @@ Public Class Form1
             Dim currentProcess As Process = Process.GetCurrentProcess()
             Dim processes() As Process = Process.GetProcessesByName(currentProcess.ProcessName)
             For Each proc As Process In processes
-                If (proc.Id <> currentProcess.Id) AndAlso (System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = currentProcess.MainModule.FileName) Then
+                If (proc.Id <> currentProcess.Id) AndAlso (System.Reflection.Assembly.GetExecutingAssembly().Location.Replace("/", "\") = proc.MainModule.FileName) Then
                     Return True
                 End If
             Next

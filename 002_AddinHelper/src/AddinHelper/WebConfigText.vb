@@ -12,13 +12,14 @@ Public Class WebConfigText
             Try
 
 
-                Dim MyWebClient As New System.Net.WebClient()
+                Using MyWebClient As New System.Net.WebClient()
 
-                MyWebClient.Credentials = CredentialCache.DefaultCredentials
-                Dim pageData() As Byte = MyWebClient.DownloadData(url)
-                text = System.Text.Encoding.Default.GetString(pageData)
+                    MyWebClient.Credentials = CredentialCache.DefaultCredentials
+                    Dim pageData() As Byte = MyWebClient.DownloadData(url)
+                    text = System.Text.Encoding.Default.GetString(pageData)
 
-                Return True
+                    Return True
+                End Using
 
             Catch ex As Exception
                 CmdExec.CmdExecute("ipconfig/flushdns", 4)
