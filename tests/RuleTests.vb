@@ -113,6 +113,7 @@ Public Class RuleTests
             Return run.Result
         Finally
             Environment.SetEnvironmentVariable("PATH", oldPath)
+            Directory.Delete(dir, True)
         End Try
     End Function
 
