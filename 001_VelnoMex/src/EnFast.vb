@@ -18,7 +18,7 @@ Module EnFast
         With xlApp ' Application
             calcState = .Calculation
             eventsState = .EnableEvents
-            .Calculation = -4135 'xlCalculationManual
+            .Calculation = Excel.XlCalculation.xlCalculationManual
             .EnableEvents = False
         End With
 
@@ -61,7 +61,7 @@ Module EnFast
             eventsState = .EnableEvents
             .ScreenUpdating = False
             .DisplayStatusBar = False
-            .Calculation = -4135 'xlCalculationManual
+            .Calculation = Excel.XlCalculation.xlCalculationManual
             .EnableEvents = False
         End With
 

@@ -273,16 +273,16 @@ Module FastInput
             .Bold = fmt.Bold
             .Italic = fmt.Italic
             .Underline = fmt.Underline
-            ' -4105 and -4142 are Excel's automatic and none color indexes. They are set by index
-            ' because an RGB Color cannot express them.
-            If fmt.ColorIndex = -4105 Or fmt.ColorIndex = -4142 Then
+            ' The automatic and none color indexes are set by index because an RGB Color cannot
+            ' express them.
+            If fmt.ColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic Or fmt.ColorIndex = Excel.XlColorIndex.xlColorIndexNone Then
                 .ColorIndex = fmt.ColorIndex
             Else
                 .Color = fmt.Color
             End If
         End With
 
-        If fmt.BkColorIndex = -4105 Or fmt.BkColorIndex = -4142 Then
+        If fmt.BkColorIndex = Excel.XlColorIndex.xlColorIndexAutomatic Or fmt.BkColorIndex = Excel.XlColorIndex.xlColorIndexNone Then
             rng.Interior.ColorIndex = fmt.BkColorIndex
         Else
             rng.Interior.Color = fmt.BkColor
@@ -293,14 +293,13 @@ Module FastInput
         Dim bd As InputFmt_Border
         For Each bd In fmt.borderList
             With rng.Borders(bd.BorderIndex)
-                ' -4142 is also Excel's no-line style. For it only the line style is set, and
-                ' weight and color are left alone.
-                If bd.lineStyle = -4142 Then
+                ' For no line only the line style is set, and weight and color are left alone.
+                If bd.lineStyle = Excel.XlLineStyle.xlLineStyleNone Then
                     .LineStyle = bd.lineStyle
                 Else
                     .LineStyle = bd.lineStyle
                     .Weight = bd.weight
-                    If bd.colorIndex = -4105 Or bd.colorIndex = -4142 Then
+                    If bd.colorIndex = Excel.XlColorIndex.xlColorIndexAutomatic Or bd.colorIndex = Excel.XlColorIndex.xlColorIndexNone Then
                         .ColorIndex = bd.colorIndex
                     Else
                         .Color = bd.color

@@ -47,6 +47,15 @@ Namespace Microsoft.Office.Interop.Excel
         xlPasteValuesAndNumberFormats = 12
     End Enum
 
+    Public Enum XlColorIndex
+        xlColorIndexAutomatic = -4105
+        xlColorIndexNone = -4142
+    End Enum
+
+    Public Enum XlLineStyle
+        xlLineStyleNone = -4142
+    End Enum
+
     Public Enum XlPasteSpecialOperation
         xlPasteSpecialOperationNone = -4142
     End Enum
