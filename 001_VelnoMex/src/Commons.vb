@@ -95,8 +95,8 @@ Friend Module Comm
         Dim s2 As Long
 
         On Error Resume Next
-        ' 17 is the Ctrl key; bit &H8000 means the key is down right now.
-        s2 = GetAsyncKeyState(17)
+        ' Bit &H8000 means the key is down right now.
+        s2 = GetAsyncKeyState(Keys.ControlKey)
         PR("GetAsyncKeyState: " & s2)
         If (s2 And &H8000) <> 0 Then
             Return True

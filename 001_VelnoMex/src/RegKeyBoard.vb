@@ -115,8 +115,8 @@ Module RegKeyBoard
         kc.isControl = True
         kc.isShift = False
         kc.isAlt = False
-        ' VK2Text shows 81 as Q, so the default is Ctrl + Q.
-        kc.nkey = 81
+        ' The default is Ctrl + Q.
+        kc.nkey = Keys.Q
 
         ' A missing or non-numeric VK keeps the whole default combination, modifiers included,
         ' because the modifier text is only read after this check.
@@ -212,8 +212,8 @@ Module RegKeyBoard
         kc.isControl = True
         kc.isShift = False
         kc.isAlt = False
-        ' VK2Text shows 68 as D, so the default is Ctrl + D.
-        kc.nkey = 68
+        ' The default is Ctrl + D.
+        kc.nkey = Keys.D
 
         If Not IsNumeric(n) Then
             Return
