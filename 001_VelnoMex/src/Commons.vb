@@ -124,7 +124,6 @@ Friend Module Comm
             For Each fi As IO.FileInfo In sDir.GetFiles
                 fi.CopyTo(dPath & "\\" & fi.Name, True)
             Next
-            Dim dDir As New IO.DirectoryInfo(dPath)
             For Each di As IO.DirectoryInfo In sDir.GetDirectories
                 If Not CopyFolder(di.FullName, dPath & "//" & di.Name) Then Exit Function
             Next

@@ -38,7 +38,7 @@ Public Class FastFmt_Form
             Dim fmt As InputFmt = m_fmtList(i - 1)
             Dim Str As String
             If v.showName = "" Then
-                Str = "文本" & CStr(i)
+                Str = "文本" & i
             Else
                 Str = v.showName
             End If
@@ -47,7 +47,7 @@ Public Class FastFmt_Form
             lv_Value.Items.Add(i.ToString(), Str, "a.png")
 
             If fmt.showName = "" Then
-                Str = "格式" & CStr(i)
+                Str = "格式" & i
             Else
                 Str = fmt.showName
             End If
@@ -71,7 +71,7 @@ Public Class FastFmt_Form
         TextBoxFmtName.Text = fmt.showName
         ' A font size of 0 is how an uncaptured format is recognised.
         If fmt.Size <> 0 Then
-            LabelFmtStat.Text = "已采集,字号:" & CStr(fmt.Size) & " 字体:" & CStr(fmt.name) & "  .."
+            LabelFmtStat.Text = "已采集,字号:" & fmt.Size & " 字体:" & fmt.name & "  .."
         Else
             LabelFmtStat.Text = "未采集"
         End If
@@ -161,7 +161,7 @@ Public Class FastFmt_Form
                 fmt.borderList.Add(bn)
             Next
         End With
-        LabelFmtStat.Text = "已提取,字号:" & CStr(fmt.Size) & " 字体.."
+        LabelFmtStat.Text = "已提取,字号:" & fmt.Size & " 字体.."
     End Sub
 
     Private Sub TextBoxValueText_KeyUp(sender As Object, e As KeyEventArgs) Handles TextBoxValueText.KeyUp

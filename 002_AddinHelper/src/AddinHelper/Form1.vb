@@ -20,7 +20,6 @@ Public Class Form1
         Dim sAddinName As String = ""
         Dim sOpParam As String = ""
 
-        Dim cmd As String = Environment.CommandLine '命令行原始内容
         Dim args = Environment.GetCommandLineArgs() '命令行数组
 
         ' Index 0 holds the executable path, so exactly two user arguments give a count of 3; any
