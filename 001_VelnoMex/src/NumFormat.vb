@@ -3,7 +3,7 @@ Imports Excel = Microsoft.Office.Interop.Excel
 Module NumFormat
 
     Dim m_list As List(Of String) = Nothing
-    Dim m_RegSectionName As String = "Audit"
+    Dim m_AppName As String = "Audit"
     ''' <summary>
     ''' Loads the three stored formats only on first use; later clicks reuse the cached list until
     ''' NumFmt_Init_Force rereads it.
@@ -121,9 +121,9 @@ Module NumFormat
         Dim fmt As String
         Dim fmt2 As String
         Dim fmt3 As String
-        fmt = GetSetting(m_RegSectionName, "NumberFormat", "NumberFmt", "")
-        fmt2 = GetSetting(m_RegSectionName, "NumberFormat", "CurrencyFmt", "")
-        fmt3 = GetSetting(m_RegSectionName, "NumberFormat", "TimeFmt", "")
+        fmt = GetSetting(m_AppName, "NumberFormat", "NumberFmt", "")
+        fmt2 = GetSetting(m_AppName, "NumberFormat", "CurrencyFmt", "")
+        fmt3 = GetSetting(m_AppName, "NumberFormat", "TimeFmt", "")
         ReadNumFmt = New List(Of String)
         ReadNumFmt.Add(fmt)
         ReadNumFmt.Add(fmt2)
@@ -138,9 +138,9 @@ Module NumFormat
         If lst.Count <> 3 Then
             Return False
         End If
-        SaveSetting(m_RegSectionName, "NumberFormat", "NumberFmt", lst(0))
-        SaveSetting(m_RegSectionName, "NumberFormat", "CurrencyFmt", lst(1))
-        SaveSetting(m_RegSectionName, "NumberFormat", "TimeFmt", lst(2))
+        SaveSetting(m_AppName, "NumberFormat", "NumberFmt", lst(0))
+        SaveSetting(m_AppName, "NumberFormat", "CurrencyFmt", lst(1))
+        SaveSetting(m_AppName, "NumberFormat", "TimeFmt", lst(2))
         Return True
     End Function
 End Module

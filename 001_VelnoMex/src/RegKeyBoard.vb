@@ -324,10 +324,10 @@ Module RegKeyBoard
     ''' </summary>
     Public Function isValidKc(ByVal kc As KeyCombine) As Boolean
 
-        Dim needCtrl As Boolean = False
+        Dim hasModifier As Boolean = False
 
         If kc.isControl = True Or kc.isShift = True Or kc.isAlt = True Then
-            needCtrl = True
+            hasModifier = True
         End If
 
         If (kc.nkey >= &H41 And kc.nkey <= &H5A) Or (kc.nkey >= &H30 And kc.nkey <= &H39) Or (kc.nkey >= &H70 And kc.nkey <= &H7B) Then
@@ -337,13 +337,13 @@ Module RegKeyBoard
         End If
 
         If kc.nkey >= &H41 And kc.nkey <= &H5A Then
-            If needCtrl = False Then
+            If hasModifier = False Then
                 Return False
             End If
         End If
 
         If kc.nkey >= &H30 And kc.nkey <= &H39 Then
-            If needCtrl = False Then
+            If hasModifier = False Then
                 Return False
             End If
         End If

@@ -210,9 +210,9 @@ L0:
             Return False
         End If
 
-        Dim iLastUsedRow As Long = startCell.Worksheet.Rows.Count
+        Dim iSheetLastRow As Long = startCell.Worksheet.Rows.Count
 
-        If startCell.Column + cols >= iLastUsedRow Then
+        If startCell.Column + cols >= iSheetLastRow Then
             Return False
         End If
 
@@ -224,7 +224,7 @@ L0:
         For n As Long = 1 To cols
             ' End(xlUp) from the sheet's last row stops at the lowest filled cell; +1 is the row
             ' below it.
-            tmp = startCell.Worksheet.Cells(iLastUsedRow, startCell.Column + n - 1).End(Excel.XlDirection.xlUp).Row + 1
+            tmp = startCell.Worksheet.Cells(iSheetLastRow, startCell.Column + n - 1).End(Excel.XlDirection.xlUp).Row + 1
 
             If tmp > Lastrow Then
                 Lastrow = tmp
