@@ -172,7 +172,7 @@ Namespace Microsoft.Office.Interop.Excel
         ''' </summary>
         Friend Sub SetColorIndex(prefix As String, index As Integer)
             SetProp(prefix & ".ColorIndex", index)
-            SetProp(prefix & ".Color", If(index = -4142, 16777215L, If(index > 0 AndAlso index <= Cell.Palette.Length, Cell.Palette(index - 1), 0L)))
+            SetProp(prefix & ".Color", If(index = XlColorIndex.xlColorIndexNone, 16777215L, If(index > 0 AndAlso index <= Cell.Palette.Length, Cell.Palette(index - 1), 0L)))
         End Sub
 
         Public ReadOnly Property Font As Font
